@@ -196,7 +196,7 @@ Public Class FrmFileDialog
         End If
 
         ' Only reached once FilePath is built. Setting the result closes the dialog.
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Windows.Forms.DialogResult.Yes
 
     End Sub
 
