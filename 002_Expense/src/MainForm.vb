@@ -194,9 +194,9 @@ Public Class MainForm
                 about.LicenseInfo = msLicenseInfo
                 Dim DlgResult As DialogResult = about.ShowDialog()
                 If DlgResult = Windows.Forms.DialogResult.Cancel And iLostDays <= 0 Then
-                    Application.Exit()
-                    ' Exit Sub stops the rest of the load, so nothing is read or shown after
-                    ' Application.Exit.
+                    ' The program ends at once: Application.Exit here would dispose the form while it
+                    ' is still being shown, and Mono then fails on it.
+                    Environment.Exit(0)
                     Exit Sub
                 ElseIf DlgResult = Windows.Forms.DialogResult.OK Then
                     msLicenseInfo = "Valid"
