@@ -12,11 +12,15 @@ namespace Welrera.Components.WindowsCEGUI.Example
 	{
 		public ExampleForm()
 		{
-			// a device's full-screen form sits at the screen's left top corner
+			// a device's full-screen form sits at the screen's left, below its 24-pixel title bar,
+			// which Display allows for when it keeps the keypad on the screen
 			this.StartPosition = FormStartPosition.Manual;
-			this.Location = new Point(0, 0);
+			this.Location = new Point(0, 24);
 			this.ClientSize = new Size(240, 268);
 			this.Text = "Calculator";
+			// the keypad's 20-pixel buttons take the form's font: a device's small font, as Mono's
+			// default is too tall for their captions
+			this.Font = new Font(this.Font.FontFamily, 7f);
 
 			TextBox txtAmount = AddBox("Amount:", 10);
 			TextBox txtRounded = AddBox("Rounded to 2 places:", 140);
