@@ -2,7 +2,9 @@
 # Stand-in for the Windows Mobile device screen: an Xvfb display whose root window reports the
 # device's working area of 240x268, which the forms size themselves to. Mono reads the working
 # area from _NET_WORKAREA only with Xinerama and RANDR off. The screen itself is larger, since
-# Mono places a window a little off the corner.
+# Mono places a window a little off the corner. A small window manager (evilwm, no borders) stands
+# in for the device's shell, which activates a form when it is tapped and gives the focus back to
+# the form below a closed dialog.
 # Usage: stubs/device-screen.sh [display]   (default :99); then run with DISPLAY set to it.
 DISPLAY_NAME=${1:-:99}
 if ! xprop -display "$DISPLAY_NAME" -root >/dev/null 2>&1; then
@@ -10,6 +12,13 @@ if ! xprop -display "$DISPLAY_NAME" -root >/dev/null 2>&1; then
         >/dev/null 2>&1 &
     for i in $(seq 50); do
         xprop -display "$DISPLAY_NAME" -root >/dev/null 2>&1 && break
+        sleep 0.1
+    done
+fi
+if ! xprop -display "$DISPLAY_NAME" -root _NET_SUPPORTING_WM_CHECK | grep -q '#'; then
+    evilwm -display "$DISPLAY_NAME" -bw 0 >/dev/null 2>&1 &
+    for i in $(seq 50); do
+        xprop -display "$DISPLAY_NAME" -root _NET_SUPPORTING_WM_CHECK | grep -q '#' && break
         sleep 0.1
     done
 fi
