@@ -43,7 +43,7 @@ namespace Welrera.Components.WindowsCEGUI
 		#region member variables
 		/// <summary>
 		/// This list is shared by every instance so that opening one calculator can hide the
-		/// others. Entries are never removed.
+		/// others. An entry is removed when its calculator is disposed with its form.
 		/// </summary>
 		private static System.Collections.ArrayList m_Calculators = new ArrayList();
 		private System.Windows.Forms.Button bDot;
@@ -130,7 +130,7 @@ namespace Welrera.Components.WindowsCEGUI
 				m_TopContainer.Controls.Add(this);
 
 				// get the current culture to see what the decimal separator is
-				m_DecimalSep = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator;
+				m_DecimalSep = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
 
 				// keep a list of the calculators that are available
 				m_Calculators.Add(this);
@@ -147,6 +147,12 @@ namespace Welrera.Components.WindowsCEGUI
             {
                 this.m_Licence = value;
             }
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            m_Calculators.Remove(this);
+            base.Dispose(disposing);
         }
 
         private void HideAll()
@@ -195,8 +201,7 @@ namespace Welrera.Components.WindowsCEGUI
 			// get the current value to use with other keys
 			try
 			{
-                // Only all-digit text is kept. Anything else, including a separator or a sign,
-                // resets the box to 0.
+                // Only a number is kept. Any other text resets the box to 0.
                 if (txtCalc.Text.Trim() != "" && IsNumeric(txtCalc.Text.Trim()))
                     CurrentValue = Decimal.Parse(txtCalc.Text);
                 else
@@ -220,7 +225,7 @@ namespace Welrera.Components.WindowsCEGUI
             // we use it this way because there might be more than 1 decimal in it. The parsing methods
             // can't take that into consideration
             foreach (char ch in value.ToCharArray())
-                if (!Char.IsDigit(ch))
+                if (!Char.IsDigit(ch) && ch != m_DecimalSep[0] && ch != '-')
                 {
                     valid = false;
                     break;
@@ -305,7 +310,7 @@ namespace Welrera.Components.WindowsCEGUI
 			this.b[6].Location = new System.Drawing.Point(m_Col3Left, m_Row2Top);
 			this.b[9].Location = new System.Drawing.Point(m_Col3Left, m_Row1Top);
 
-            string m_DecimalSep = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator;
+            string m_DecimalSep = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
 
             // decimal point
 			bDot = new System.Windows.Forms.Button();
@@ -473,7 +478,7 @@ namespace Welrera.Components.WindowsCEGUI
 
 				if (Integer)
 				{
-					string sInt = CurrentValue.ToString();
+					string sInt = txtCalc.Text;
 					// If the value already holds a separator, the text is restarted at "0" so only
 					// one separator ends up in it.
 					if (sInt.IndexOf(m_DecimalSep) >= 0)
@@ -618,13 +623,14 @@ namespace Welrera.Components.WindowsCEGUI
 					dblAcc = dblAcc * dblSec;
 					break;
 				case "/":
-					dblAcc = dblAcc / dblSec;
+					// a zero divisor gives 0, as AC would
+					dblAcc = dblSec == 0 ? 0 : dblAcc / dblSec;
 					break;
 				case "∆":
 					// Discount percentage is the drop from the first value to the second, as a
 					// percentage of the first. For example, 200 then 150 gives (1 - 150/200) * 100
-					// = 25.
-					dblAcc = (1 - dblSec/dblAcc) * 100;
+					// = 25. A first value of 0 gives 0.
+					dblAcc = dblAcc == 0 ? 0 : (1 - dblSec/dblAcc) * 100;
 					break;
 			}
 		

@@ -52,7 +52,7 @@ namespace Welrera.Components.WindowsCEGUI.Tests
 
 		private static string Sep
 		{
-			get { return CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator; }
+			get { return CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator; }
 		}
 
 		[Fact]
@@ -115,6 +115,16 @@ namespace Welrera.Components.WindowsCEGUI.Tests
 
 			Press(calc, box, "9", "/", "AC");
 			Assert.Equal("0", box.Text);
+
+			// the separator starts the second number at 0
+			Press(calc, box, "1", "2", "+", Sep, "5", "=");
+			Assert.Equal(12.5m.ToString(), box.Text);
+
+			// a zero divisor gives 0 and the keypad goes on
+			Press(calc, box, "9", "/", "0", "=");
+			Assert.Equal("0", box.Text);
+			Press(calc, box, "2", "+", "3", "=");
+			Assert.Equal("5", box.Text);
 		}
 
 		[Fact]
@@ -129,6 +139,9 @@ namespace Welrera.Components.WindowsCEGUI.Tests
 
 			Press(calc, box, "AC", "2", "0", "0", "∆", "1", "5", "0", "=");
 			Assert.Equal(25.00m.ToString(), box.Text);
+
+			Press(calc, box, "AC", "0", "∆", "5", "=");
+			Assert.Equal("0", box.Text);
 		}
 
 		[Fact]
