@@ -39,7 +39,7 @@ Public Class FrmFileDialog
     Private Sub FrmFileDialog_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         'Show Parent Form
-        Me.ParentForm.Show()
+        If Not IsNothing(Me.ParentForm) Then Me.ParentForm.Show()
 
     End Sub
 
@@ -61,7 +61,7 @@ Public Class FrmFileDialog
         ScreenWidth = Screen.PrimaryScreen.WorkingArea.Width - 5
 
         'Hide Parent Form
-        Me.ParentForm.Hide()
+        If Not IsNothing(Me.ParentForm) Then Me.ParentForm.Hide()
 
         'Size Controls
         Me.CboFolder.Width = ScreenWidth

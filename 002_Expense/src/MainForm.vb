@@ -132,28 +132,26 @@ Public Class MainForm
 
         Cursor.Current = Cursors.WaitCursor
         dsExpenses = objData.GetAll
-        ' With no table in the data set, the list, balance and menus are left as they were.
-        If dsExpenses.Tables.Count = 0 Then
-            Exit Sub
-        Else
-            lvwNotes.Items.Clear()
-        End If
+        lvwNotes.Items.Clear()
 
         Dim amount As Decimal = 0
-        ' Only rows with id >= 0 are shown, ordered by date in the current sort direction.
-        ' Sub-items are added in a fixed order: date, description, amount, type, id, notes. Other
-        ' methods read type, id and notes back by index 3, 4 and 5 from the zero-width columns.
-        For Each oCurrentRow In dsExpenses.Tables(0).Select("id >= 0", "date " & GetSortType(miSortType))
-            oLstItem = New ListViewItem(FormatDateTime(CType(oCurrentRow.Item("date"), Date), DateFormat.ShortDate))
-            oLstItem.SubItems.Add(oCurrentRow.Item("desc").ToString())
-            oLstItem.SubItems.Add(FormatNumber(oCurrentRow.Item("amount").ToString(), 2))
-            oLstItem.SubItems.Add(oCurrentRow.Item("type").ToString())
-            oLstItem.SubItems.Add(oCurrentRow.Item("id").ToString())
-            oLstItem.SubItems.Add(oCurrentRow.Item("notes").ToString())
-            lvwNotes.Items.Add(oLstItem)
-            ' The balance is the plain sum of the stored amounts, so their signs decide the total.
-            amount += oCurrentRow.Item("amount")
-        Next
+        ' With no table in the data set, the list stays empty and the balance is 0.
+        If dsExpenses.Tables.Count > 0 Then
+            ' Only rows with id >= 0 are shown, ordered by date in the current sort direction.
+            ' Sub-items are added in a fixed order: date, description, amount, type, id, notes. Other
+            ' methods read type, id and notes back by index 3, 4 and 5 from the zero-width columns.
+            For Each oCurrentRow In dsExpenses.Tables(0).Select("id >= 0", "date " & GetSortType(miSortType))
+                oLstItem = New ListViewItem(FormatDateTime(CType(oCurrentRow.Item("date"), Date), DateFormat.ShortDate))
+                oLstItem.SubItems.Add(oCurrentRow.Item("desc").ToString())
+                oLstItem.SubItems.Add(FormatNumber(oCurrentRow.Item("amount").ToString(), 2))
+                oLstItem.SubItems.Add(oCurrentRow.Item("type").ToString())
+                oLstItem.SubItems.Add(oCurrentRow.Item("id").ToString())
+                oLstItem.SubItems.Add(oCurrentRow.Item("notes").ToString())
+                lvwNotes.Items.Add(oLstItem)
+                ' The balance is the plain sum of the stored amounts, so their signs decide the total.
+                amount += oCurrentRow.Item("amount")
+            Next
+        End If
         LblBalance.Text = FormatNumber(amount, 2)
         EnableMenus()
         SelectListItem()
@@ -538,6 +536,7 @@ Public Class MainForm
                             Try
                                 liKeyValue = objData.Add(lDate, sDesc, lAmt, liType, sNotes)
                             Catch ex As Exception
+                                liKeyValue = -1
                             End Try
                             ' Only keys that are not negative count towards the imported total
                             ' shown at the end.
@@ -597,7 +596,7 @@ Public Class MainForm
                 objProgressForm.LblResult.Text = ""
                 objProgressForm.Show()
                 Dim iCount As Integer
-                Dim sr As StreamWriter
+                Dim sr As StreamWriter = Nothing
                 Try
                     'Create a new CSV file and write the datarows to file
                     sr = New StreamWriter(sFilePath)
@@ -649,6 +648,7 @@ Public Class MainForm
                     objProgressForm.LblResult.Text = iCount & " records exported sucessfully!"
                     objProgressForm.MenuItem1.Enabled = True
                 Catch ex As Exception
+                    If Not IsNothing(sr) Then sr.Close()
                     objProgressForm.Close()
                     MessageBox.Show("Error in exporting to CSV file! " & ex.Message, "Error")
                 End Try
@@ -765,10 +765,14 @@ Public Class MainForm
         If oSaveAs.ShowDialog() = DialogResult.Yes Then
             If oSaveAs.FilePath <> String.Empty Then
                 ' File.Copy without the overwrite flag throws when the target exists. The current
-                ' path changes only after the copy succeeds.
-                File.Copy(msCurrentDataFile, oSaveAs.FilePath)
-                msCurrentDataFile = oSaveAs.FilePath
-                SetFormCaption()
+                ' path changes only after the copy succeeds; a failed copy is reported.
+                Try
+                    File.Copy(msCurrentDataFile, oSaveAs.FilePath)
+                    msCurrentDataFile = oSaveAs.FilePath
+                    SetFormCaption()
+                Catch ex As Exception
+                    MessageBox.Show("Error saving file!" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                End Try
             End If
         End If
         lvwNotes.Focus()

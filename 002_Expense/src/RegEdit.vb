@@ -72,14 +72,14 @@ Public Module RegEdit
     End Function
 
     ''' <summary>
-    ''' Reads into a 255-character buffer; a failed read and an exception both give an empty string,
-    ''' the same as a stored empty value.
+    ''' Reads into a 255-character buffer, whose size the native call takes in bytes; a failed
+    ''' read and an exception both give an empty string, the same as a stored empty value.
     ''' </summary>
     Public Function RegistryGetValue(ByVal iKey As Integer, ByVal sValueName As String) As String
         Dim sValue As New StringBuilder(255)
         Dim iRet As Integer
         Dim lpRes As Integer = 0
-        Dim iLen As Integer = 255
+        Dim iLen As Integer = 255 * 2
         Dim sValue2 As String = String.Empty
 
         Try

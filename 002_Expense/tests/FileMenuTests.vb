@@ -42,6 +42,18 @@ Public Class FileMenuTests
         Assert.Equal("Expense - " & msName, moForm.Text)
         Assert.Equal({"Hotel"}, ListColumn(1))
         Assert.Equal(FormatNumber(-80D, 2), moForm.LblBalance.Text)
+
+        ' an XML file with no expense table opens as an empty list
+        File.WriteAllText("/My Documents/" & msName & "-empty.xml", "<Expenses />")
+        Answer(PickFile(msName & "-empty"))
+        moForm.mnuOpen.PerformClick()
+        Assert.Equal("Expense - " & msName & "-empty", moForm.Text)
+        Assert.Equal(0, moForm.lvwNotes.Items.Count)
+        Assert.Equal("0.00", moForm.LblBalance.Text)
+
+        ' the dialog also opens and cancels without a parent form
+        Answer(Click("Cancel"))
+        Assert.Equal(DialogResult.Cancel, New FrmFileDialog().ShowDialog())
     End Sub
 
     <Fact>
@@ -60,6 +72,13 @@ Public Class FileMenuTests
                End Sub, Click("OK"))
         moForm.mnuSaveAs.PerformClick()
         Assert.Equal({"Save As...", "File Exists"}, Shown)
+
+        ' a data file that is gone can't be copied: that is reported and the copy stays current
+        File.Delete(MyDocuments(msName & ".xml").Replace("\", "/"))
+        Answer(PickFile(msName & "-copy"), Click("OK"))
+        moForm.mnuSaveAs.PerformClick()
+        Assert.Equal({"Save As...", "Error"}, Shown)
+        Assert.Equal("Expense - " & msName, moForm.Text)
     End Sub
 
     <Fact>

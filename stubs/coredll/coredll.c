@@ -116,6 +116,7 @@ int RegCloseKey(int hKey)
     return 0;
 }
 
+/* The size is in bytes, as the device counts them for its two-byte characters. */
 int RegQueryValueEx(int hKey, const char *lpValueName, const char *lpReserved, int *lpType,
                     char *lpData, int *lpcbData)
 {
@@ -131,13 +132,13 @@ int RegQueryValueEx(int hKey, const char *lpValueName, const char *lpReserved, i
         if (!split_line(line, &key, &name, &value) || strcmp(key, wanted) || strcmp(name, lpValueName))
             continue;
         *lpType = REG_SZ;
-        if ((int)strlen(value) + 1 > *lpcbData) {
+        if (((int)strlen(value) + 1) * 2 > *lpcbData) {
             result = ERROR_MORE_DATA;
         } else {
             strcpy(lpData, value);
             result = 0;
         }
-        *lpcbData = (int)strlen(value) + 1;
+        *lpcbData = ((int)strlen(value) + 1) * 2;
         break;
     }
     fclose(f);
