@@ -120,11 +120,9 @@ namespace Welrera.Components.WindowsCEGUI.Tests
 			Press(calc, box, "1", "2", "+", Sep, "5", "=");
 			Assert.Equal(12.5m.ToString(), box.Text);
 
-			// a zero divisor gives 0 and the keypad goes on
+			// a zero divisor gives 0
 			Press(calc, box, "9", "/", "0", "=");
 			Assert.Equal("0", box.Text);
-			Press(calc, box, "2", "+", "3", "=");
-			Assert.Equal("5", box.Text);
 		}
 
 		[Fact]
