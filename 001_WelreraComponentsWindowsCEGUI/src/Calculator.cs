@@ -179,9 +179,8 @@ namespace Welrera.Components.WindowsCEGUI
 			this.Location = m_Container.PointToScreen(this.Location);
 
             // the location is relative to the parent
-            Point tempParentPoint = m_TopContainer.Location;
             // Converts the screen position back so it is relative to the top container.
-            this.Top -= tempParentPoint.Y;
+            this.Top -= m_TopContainer.Location.Y;
 
 			// if display is too close to the bottom of the screen, then display above the textbox
 			Point below = m_Container.PointToScreen(new Point(0, this.Bottom));
@@ -310,8 +309,6 @@ namespace Welrera.Components.WindowsCEGUI
 			this.b[6].Location = new System.Drawing.Point(m_Col3Left, m_Row2Top);
 			this.b[9].Location = new System.Drawing.Point(m_Col3Left, m_Row1Top);
 
-            string m_DecimalSep = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator;
-
             // decimal point
 			bDot = new System.Windows.Forms.Button();
 			bDot.Size = new System.Drawing.Size(m_ButtonSize,m_ButtonSize);
@@ -395,22 +392,22 @@ namespace Welrera.Components.WindowsCEGUI
 		private void btn_clk(System.Object obj, System.EventArgs ea)
 		{
 			Button bObj = (Button)obj;
-			ClickButtom(bObj.Text);
+			ClickButton(bObj.Text);
 		}
 		private void btn_Oper(System.Object obj, System.EventArgs ea)
 		{
 			Button bObj = (Button)obj;
-			ClickButtom(bObj.Text);
+			ClickButton(bObj.Text);
 		}
 		private void btn_clr(System.Object obj, System.EventArgs ea)
 		{
 			Button bObj = (Button)obj;
-			ClickButtom(bObj.Text);
+			ClickButton(bObj.Text);
 		}
 		private void btn_equ(System.Object obj, System.EventArgs ea)
 		{
 			Button bObj = (Button)obj;
-			ClickButtom(bObj.Text);
+			ClickButton(bObj.Text);
 		}
 		private void m_btnShow_Click(System.Object sender, System.EventArgs e)
 		{
@@ -464,7 +461,7 @@ namespace Welrera.Components.WindowsCEGUI
 					Integer = false;
 			}
 		}
-		private void ClickButtom(string Caption)
+		private void ClickButton(string Caption)
 		{
 			// get the current value from the text box
 			if (txtCalc.Text != "")
