@@ -55,7 +55,7 @@ Public Class MainForm
         oAddForm.Text = "Add"
         Try
             If oAddForm.ShowDialog() = DialogResult.Yes Then
-                Dim liKeyValue As Object = 0
+                Dim liKeyValue As Integer = 0
                 'Add values to dataset
                 liKeyValue = objData.Add(CDate(oAddForm.TxtDate.Text), oAddForm.TxtDesc.Text, CDec(oAddForm.TxtAmount.Text), oAddForm.CboType.SelectedIndex, oAddForm.TxtNotes.Text)
                 'Add the new record to the listview
@@ -76,11 +76,10 @@ Public Class MainForm
         Dim lResult As Integer
         If lvwNotes.Items.Count > 0 Then
             lResult = MsgBox("All expenses will be deleted! Are you sure you want to delete all?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Confirm")
-            ' 6 is the Yes result of MsgBox. Two separate Yes answers are needed before everything
-            ' is deleted.
-            If lResult = 6 Then
+            ' Two separate Yes answers are needed before everything is deleted.
+            If lResult = MsgBoxResult.Yes Then
                 lResult = MsgBox("Please take a backup using Expense/Export if you wish! Please re-confirm to delete all!", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Confirm")
-                If lResult = 6 Then
+                If lResult = MsgBoxResult.Yes Then
                     If objData.ClearAll() Then
                         'Delete from the List
                         lvwNotes.Items.Clear()
@@ -102,7 +101,7 @@ Public Class MainForm
         If lvwNotes.Items.Count > 0 Then
             If Not IsNothing(lvwNotes.FocusedItem) Then
                 lResult = MsgBox("The selected expense will be deleted! Are you sure?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Confirm")
-                If lResult = 6 Then
+                If lResult = MsgBoxResult.Yes Then
                     'Try deleting from dataset
                     If objData.Delete(CInt(lvwNotes.FocusedItem.SubItems(4).Text)) Then
                         'Delete from the List
@@ -176,7 +175,7 @@ Public Class MainForm
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim iLostDays As Integer
-        Dim Top, Left As Object
+        Dim ScreenHeight, ScreenWidth As Object
         Cursor.Current = Cursors.WaitCursor
 
         ' ValidateKey returns "Valid" or text for a number of days. Text that isn't numeric leaves
@@ -204,10 +203,10 @@ Public Class MainForm
             End If
         End If
         'Setting the Column header for the Notes
-        Top = Screen.PrimaryScreen.WorkingArea.Height
-        Left = Screen.PrimaryScreen.WorkingArea.Width
-        lvwNotes.Width = Left
-        lvwNotes.Height = Top - LblBalance.Height
+        ScreenHeight = Screen.PrimaryScreen.WorkingArea.Height
+        ScreenWidth = Screen.PrimaryScreen.WorkingArea.Width
+        lvwNotes.Width = ScreenWidth
+        lvwNotes.Height = ScreenHeight - LblBalance.Height
 
 
         LblBalance.Top = lvwNotes.Height
@@ -239,7 +238,7 @@ Public Class MainForm
             sFontSize = RegistryGetValue(iSettings, "FontSize")
             sSortType = RegistryGetValue(iSettings, "SortType")
             sColumnWidths = RegistryGetValue(iSettings, "ColWidth")
-            sArr = sColumnWidths.Split(CType(":", Char))
+            sArr = sColumnWidths.Split(":"c)
         Catch ex As Exception
         Finally
             ' The Finally block applies the settings even when the registry read fails part way.
@@ -294,19 +293,19 @@ Public Class MainForm
 
         ' Up on the first item wraps to the last one. Down on the last item clears its focus, so a
         ' later Enter with nothing focused opens Add instead of View.
-        Dim sCount As Integer = lvwNotes.Items.Count - 1
-        If sCount < 0 Then Exit Sub
+        Dim iLastIndex As Integer = lvwNotes.Items.Count - 1
+        If iLastIndex < 0 Then Exit Sub
 
         If e.KeyCode = Keys.Up Then
             If lvwNotes.Items.Item(0).Focused Then
-                lvwNotes.Items.Item(sCount).Focused = True
+                lvwNotes.Items.Item(iLastIndex).Focused = True
                 e.Handled = True
             End If
         End If
 
         If e.KeyCode = Keys.Down Then
-            If lvwNotes.Items.Item(sCount).Focused Then
-                lvwNotes.Items.Item(sCount).Focused = False
+            If lvwNotes.Items.Item(iLastIndex).Focused Then
+                lvwNotes.Items.Item(iLastIndex).Focused = False
             End If
         End If
     End Sub
@@ -481,7 +480,7 @@ Public Class MainForm
                         If sLine.EndsWith("""") Then
                             sLine = sLine.Remove(sLine.IndexOf(""""c), 1)
                             sLine = sLine.Remove(sLine.LastIndexOf(""""c), 1)
-                            fields = sLine.Split(CType("|", Char))
+                            fields = sLine.Split("|"c)
 
                             ' Defaults for a record are today's date, empty text, a zero amount
                             ' and type 0 (paid).
@@ -715,8 +714,8 @@ Public Class MainForm
     Private Sub SetFont(ByVal size As FontSize)
         ' Sizes 1, 2 and 3 map to 9, 11 and 13 points; 11 matches the designer's default list
         ' font.
-        Dim size1 As Single = CType(Switch(size = FontSize.Small, 9, size = FontSize.Medium, 11, size = FontSize.Large, 13), Single)
-        Dim myFont As New Font(lvwNotes.Font.Name, size1, FontStyle.Regular)
+        Dim sngSize As Single = CType(Switch(size = FontSize.Small, 9, size = FontSize.Medium, 11, size = FontSize.Large, 13), Single)
+        Dim myFont As New Font(lvwNotes.Font.Name, sngSize, FontStyle.Regular)
         lvwNotes.Font = myFont
         mnuFontMedium.Checked = (size = FontSize.Medium)
         mnuFontSmall.Checked = (size = FontSize.Small)
