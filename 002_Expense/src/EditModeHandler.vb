@@ -18,8 +18,7 @@ Public Class EditModeHandler
         Try
 
             Dim hwnd As Integer = GetFocus()
-            Dim emi As Integer = SendMessage(hwnd, EM_SETINPUTMODE, 0, EIM_TEXT)
-            Return emi
+            Return SendMessage(hwnd, EM_SETINPUTMODE, 0, EIM_TEXT)
 
         Catch ex As Exception
 
@@ -37,8 +36,7 @@ Public Class EditModeHandler
         Try
 
             Dim hwnd As Integer = GetFocus()
-            Dim emi As Integer = SendMessage(hwnd, EM_SETINPUTMODE, 0, EIM_NUMBERS)
-            Return emi
+            Return SendMessage(hwnd, EM_SETINPUTMODE, 0, EIM_NUMBERS)
 
         Catch ex As Exception
 

@@ -80,16 +80,16 @@ Public Module RegEdit
         Dim iRet As Integer
         Dim lpRes As Integer = 0
         Dim iLen As Integer = 255 * 2
-        Dim sValue2 As String = String.Empty
+        Dim sRet As String = String.Empty
 
         Try
             iRet = RegQueryValueEx(iKey, sValueName, String.Empty, lpRes, sValue, iLen)
-            If iRet = 0 Then sValue2 = sValue.ToString
+            If iRet = 0 Then sRet = sValue.ToString
         Catch ex As Exception
             'return a blank string by default
         End Try
 
-        Return sValue2
+        Return sRet
     End Function
 
     ''' <summary>
